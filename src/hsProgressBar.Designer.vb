@@ -9,6 +9,7 @@ Partial Class hsProgressBar
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then Timy.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

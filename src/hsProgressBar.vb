@@ -45,7 +45,7 @@ Public Class hsProgressBar
             Return pValue
         End Get
         Set(ByVal Val As Int32)
-            ' Value is clamped against the Maximum at the time it is set.
+            ' Value is clamped against the Maximum; lowering Maximum clamps it again.
             If Val > pMaximum Then
                 pValue = pMaximum
             ElseIf Val < 0 Then
@@ -67,6 +67,7 @@ Public Class hsProgressBar
             Else
                 pMaximum = Val
             End If
+            If pValue > pMaximum Then pValue = pMaximum
         End Set
     End Property
 

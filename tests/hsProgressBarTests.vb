@@ -31,7 +31,16 @@ Public Class hsProgressBarTests
         Assert.Equal(200, img.Width)
         Assert.Equal(Color.LawnGreen.ToArgb(), img.GetPixel(65, 10).ToArgb())
         Assert.Equal(SystemColors.Control.ToArgb(), img.GetPixel(66, 10).ToArgb())
+
+        ' Once disposed with its form, the control's Timer draws no more.
         bar.FindForm().Dispose()
+        Dim last As Image = bar.BackgroundImage
+        Dim deadline As Date = Date.Now.AddMilliseconds(500)
+        Do While Date.Now < deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Assert.Same(last, bar.BackgroundImage)
     End Sub
 
     <Fact>
@@ -90,6 +99,10 @@ Public Class hsProgressBarTests
         Assert.Equal(1, bar.Value)
         bar.Value = -3
         Assert.Equal(0, bar.Value)
+        bar.Maximum = 100
+        bar.Value = 50
+        bar.Maximum = 10
+        Assert.Equal(10, bar.Value)
         bar.Dispose()
     End Sub
 
