@@ -10,16 +10,23 @@ Public Class hsProgressBarTests
         Return bar
     End Function
 
-    ' Pumps the message loop until the control's own Timer has drawn a new bar.
-    Private Function Tick(ByVal bar As Global.hsProgressBar.hsProgressBar) As Bitmap
+    ' Pumps the message loop until the control's own Timer draws a new bar or the time is up.
+    Private Function Pump(ByVal bar As Global.hsProgressBar.hsProgressBar, ByVal seconds As Double) As Image
         Dim before As Image = bar.BackgroundImage
-        Dim deadline As Date = Date.Now.AddSeconds(10)
+        Dim deadline As Date = Date.Now.AddSeconds(seconds)
         Do While bar.BackgroundImage Is before AndAlso Date.Now < deadline
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
-        Assert.NotSame(before, bar.BackgroundImage)
-        Return CType(bar.BackgroundImage, Bitmap)
+        Return bar.BackgroundImage
+    End Function
+
+    ' Waits for the control's own Timer to draw a new bar.
+    Private Function Tick(ByVal bar As Global.hsProgressBar.hsProgressBar) As Bitmap
+        Dim before As Image = bar.BackgroundImage
+        Dim img As Image = Pump(bar, 10)
+        Assert.NotSame(before, img)
+        Return CType(img, Bitmap)
     End Function
 
     <Fact>
@@ -35,12 +42,7 @@ Public Class hsProgressBarTests
         ' Once disposed with its form, the control's Timer draws no more.
         bar.FindForm().Dispose()
         Dim last As Image = bar.BackgroundImage
-        Dim deadline As Date = Date.Now.AddMilliseconds(500)
-        Do While Date.Now < deadline
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop
-        Assert.Same(last, bar.BackgroundImage)
+        Assert.Same(last, Pump(bar, 0.5))
     End Sub
 
     <Fact>
