@@ -9,7 +9,7 @@ Partial Class hsProgressBar
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
-            If disposing Then Timy.Dispose()
+            If disposing Then drawTimer.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

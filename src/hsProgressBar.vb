@@ -13,7 +13,7 @@ Public Class hsProgressBar
     ''' All drawing and label layout happen on each tick, so property changes appear only on the
     ''' next tick.
     ''' </summary>
-    Private WithEvents Timy As New Timer
+    Private WithEvents drawTimer As New Timer
 
     Public Sub New()
         MyBase.New()
@@ -29,7 +29,7 @@ Public Class hsProgressBar
 
         lblProgress.TextAlign = ContentAlignment.MiddleCenter
 
-        Timy.Enabled = True
+        drawTimer.Enabled = True
 
         Me.BorderStyle = Windows.Forms.BorderStyle.Fixed3D
 
@@ -104,7 +104,7 @@ Public Class hsProgressBar
             lblText = Status
         End Set
     End Property
-    Private Sub Timy_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timy.Tick
+    Private Sub drawTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles drawTimer.Tick
         Try
 
             Dim ctl As Integer
