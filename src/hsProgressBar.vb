@@ -107,17 +107,17 @@ Public Class hsProgressBar
     Private Sub drawTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles drawTimer.Tick
         Try
 
-            Dim ctl As Integer
-            Dim Visibly As Boolean = False
+            Dim barWidth As Integer
+            Dim captionVisible As Boolean = False
             ' "/" divides as floating point and the result rounds to an Integer; Maximum 3 with
             ' Value 1 gives 33.33, so 33.
             Dim Perc As Integer = ((100 / pMaximum) * pValue)
 
             If ShowLabel = True Or ShowLabelPercent = True Then
-                Visibly = True
+                captionVisible = True
                 Me.MinimumSize = New Size(lblProgress.Width + 10, 23)
             Else
-                Visibly = False
+                captionVisible = False
                 Me.MinimumSize = New Size(100, 23)
             End If
 
@@ -134,7 +134,7 @@ Public Class hsProgressBar
                 lblProgress.Text = Perc & "% "
             End If
 
-            If Visibly = True Then
+            If captionVisible = True Then
                 lblProgress.Visible = True
             Else
                 lblProgress.Visible = False
@@ -147,21 +147,21 @@ Public Class hsProgressBar
 
             Dim img As New Bitmap(Me.Width, Me.Height)
             Dim g As Graphics = Graphics.FromImage(img)
-            Dim ColorOf As Brush = Brushes.LawnGreen
+            Dim barBrush As Brush = Brushes.LawnGreen
             Select Case ProgState
                 Case State.Normal
-                    ColorOf = Brushes.LawnGreen
+                    barBrush = Brushes.LawnGreen
                 Case State.Paused
-                    ColorOf = Brushes.Yellow
+                    barBrush = Brushes.Yellow
                 Case State.Problem
-                    ColorOf = Brushes.Red
+                    barBrush = Brushes.Red
             End Select
 
             g.Clear(System.Drawing.SystemColors.Control)
             ' Bar width in pixels scales with the control width; width 165 at 50% gives 82.5,
             ' rounded to 82.
-            ctl = Me.Width / 100 * Perc
-            g.FillRectangle(ColorOf, 0, 0, ctl, Me.Height)
+            barWidth = Me.Width / 100 * Perc
+            g.FillRectangle(barBrush, 0, 0, barWidth, Me.Height)
             ' The new bitmap is assigned before the old one is disposed, so the control never
             ' holds a disposed image.
             Dim oldImage As Image = Me.BackgroundImage
