@@ -100,8 +100,8 @@ Public Class hsProgressBar
         Get
             Return lblText
         End Get
-        Set(ByVal Status As String)
-            lblText = Status
+        Set(ByVal value As String)
+            lblText = value
         End Set
     End Property
     Private Sub drawTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles drawTimer.Tick
