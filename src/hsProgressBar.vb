@@ -67,7 +67,7 @@ Public Class hsProgressBar
             Else
                 pMaximum = Val
             End If
-            If pValue > pMaximum Then pValue = pMaximum
+            Value = pValue
         End Set
     End Property
 
